@@ -44,6 +44,24 @@ Partial Public Class Ribbon1
 
     End Sub
 
+    ''' <summary>
+    ''' 計算開始: reads the inputs and, when none is wrong, takes sheet 2's train pictures and runs them.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+        Try
+            IniSet()
+            InCntl()
+            If iErr = 0 Then
+                For j = 1 To 3
+                    PictE3(j) = Globals.Sheet2.Shapes.Item("PictE3_" & j)
+                Next
+                CalRun()
+            End If
+        Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show("予期しないエラーが発生しました。[" & ex.Message & "]")
+        End Try
+    End Sub
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button2.Click
         Try
             ResetSt()
