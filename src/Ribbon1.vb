@@ -534,6 +534,31 @@ Partial Public Class Ribbon1
     End Sub
 
     ''' <summary>
+    ''' Puts sheet 2 back as before a run: the NG marks and messages of rows 7 to 9 go and their red
+    ''' font turns black, and the countdown and the results in rows 27 to 30 are cleared.
+    ''' </summary>
+    Private Sub ResetSt()
+        Globals.Sheet2.Select()
+        Dim WB As Microsoft.Office.Interop.Excel.Worksheet
+        WB = CType(Globals.ThisWorkbook.Application.ActiveSheet, Microsoft.Office.Interop.Excel.Worksheet)
+
+        For iRow = 7 To 9
+            WB.Cells(iRow, 13).Value = ""
+            WB.Cells(iRow, 14).Value = ""
+            For jCol = 10 To 14
+                WB.Cells(iRow, jCol).Font.color = RGB(0, 0, 0)
+            Next
+        Next
+        WB.Cells(2, 2).Value = ""
+        For iRow = 27 To 30
+            For jCol = 10 To 12
+                WB.Cells(iRow, jCol).Value = ""
+            Next
+        Next
+
+    End Sub
+
+    ''' <summary>
     ''' These helpers fill indices 1 to iE only; index 0 is left as it was.
     ''' </summary>
     Private Sub CLaI1(ByRef IArry() As Integer, ByVal iE As Integer, ByVal IVal As Integer)
