@@ -415,7 +415,7 @@ Partial Public Class Ribbon1
                         Next i
 
                         Vc2(j) = Vc(j)
-                        If StopStation(iMC, j) <> 0 Then            '停車
+                        If StopStation(iMC + 1, j) <> 0 Then            '停車
                             ' Tol is the distance left to the end of section iMC, in map units.
                             Tol = SmLng(iMC) - Sl2(j)
                             If Tol > 0.0# And Tol < (2.0# / Vlimit) Then
@@ -425,7 +425,7 @@ Partial Public Class Ribbon1
                         ' This runs after the sine slowdown and overrides it inside the last km,
                         ' so the order matters. Example: 0.5 km left gives 0.501 of the set speed;
                         ' the 0.001 floor keeps the train moving.
-                        If StopStation(iMC, j) <> 0 Then            '停車
+                        If StopStation(iMC + 1, j) <> 0 Then            '停車
                             Tolx = SmLng(iMC) - Sl2(j)
                             If Tolx > 0.0# And Tolx < (1.0# / Vlimit) Then
                                 Vc2(j) = (0.001 + Tolx / (1.0# / Vlimit)) * Vc(j)
