@@ -81,7 +81,7 @@ Partial Public Class Ribbon1
         ClaD1(IntvCar, 3, 0.0#)
         ClaD1(VoCar, 3, 0.0#)
         nCar = 0
-        CLaI1(MoveCar, 3, 0)
+        ClaI1(MoveCar, 3, 0)
 
         For i = 1 To 3
 
@@ -184,7 +184,7 @@ Partial Public Class Ribbon1
 
         ' Maps a point index to a NameStation number; 0 means no station at that point. IDumm in
         ' CalRun repeats the same point list, and the two must match.
-        CLaI1(PtStation, nPt, 0)
+        ClaI1(PtStation, nPt, 0)
         PtStation(1) = 1
         PtStation(3) = 2
         PtStation(6) = 3
@@ -319,7 +319,7 @@ Partial Public Class Ribbon1
         ClaD1(TC1, 3, 0.0#)
         ClaD1(Sl2, 3, 0.0#)
         ClaD1(SL1, 3, 0.0#)
-        CLaI1(FLag1, 3, 0)
+        ClaI1(FLag1, 3, 0)
 
         nMoveCar = 0
         For j = 1 To 3
@@ -561,7 +561,7 @@ Partial Public Class Ribbon1
     ''' <summary>
     ''' These helpers fill indices 1 to iE only; index 0 is left as it was.
     ''' </summary>
-    Private Sub CLaI1(ByRef IArry() As Integer, ByVal iE As Integer, ByVal IVal As Integer)
+    Private Sub ClaI1(ByRef IArry() As Integer, ByVal iE As Integer, ByVal IVal As Integer)
         Dim j As Integer
         For j = 1 To iE
             IArry(j) = IVal
