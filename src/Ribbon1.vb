@@ -305,7 +305,7 @@ Partial Public Class Ribbon1
         Dim Tol As Double
         Dim iMC As Integer
 
-        Dim Vlimit As Double
+        Dim KmPerUnit As Double
         Dim iFlagEnd As Integer
         Dim stDumm(3) As String
         Dim FcTm2 As Double
@@ -328,7 +328,7 @@ Partial Public Class Ribbon1
         '各台車時刻刻み時間の計算
         FcTm2 = 1.0#
         ' Km per map unit: the whole route of SmLng(nM) map units is taken as 351.8 km.
-        Vlimit = 351.8 / SmLng(nM)
+        KmPerUnit = 351.8 / SmLng(nM)
 
         ClaI1(FlagSt, 3, 0)
         iFlagEnd = 0
@@ -341,8 +341,8 @@ Partial Public Class Ribbon1
         For j = 1 To 3
             If MoveCar(j) <> 0 Then
                 ' Converts km/h to map units per second. Example: 360 km/h is 0.1 km/s, which is
-                ' then divided by Vlimit.
-                Vc(j) = (VoCar(j) / 3600.0#) / Vlimit
+                ' then divided by KmPerUnit.
+                Vc(j) = (VoCar(j) / 3600.0#) / KmPerUnit
             End If
         Next j
 
@@ -418,7 +418,7 @@ Partial Public Class Ribbon1
                         If StopStation(iMC + 1, j) <> 0 Then            '停車
                             ' Tol is the distance left to the end of section iMC, in map units.
                             Tol = SmLng(iMC) - Sl2(j)
-                            If Tol > 0.0# And Tol < (2.0# / Vlimit) Then
+                            If Tol > 0.0# And Tol < (2.0# / KmPerUnit) Then
                                 Vc2(j) = (1.00001 - Math.Sin(Tol / 2.0# * Pi / 2.0#)) * Vc(j)
                             End If
                         End If
@@ -427,8 +427,8 @@ Partial Public Class Ribbon1
                         ' the 0.001 floor keeps the train moving.
                         If StopStation(iMC + 1, j) <> 0 Then            '停車
                             Tolx = SmLng(iMC) - Sl2(j)
-                            If Tolx > 0.0# And Tolx < (1.0# / Vlimit) Then
-                                Vc2(j) = (0.001 + Tolx / (1.0# / Vlimit)) * Vc(j)
+                            If Tolx > 0.0# And Tolx < (1.0# / KmPerUnit) Then
+                                Vc2(j) = (0.001 + Tolx / (1.0# / KmPerUnit)) * Vc(j)
                             End If
                         End If
 
@@ -436,10 +436,10 @@ Partial Public Class Ribbon1
                         SL1(j) = Sl2(j) + Vc2(j) * FcTm2
                         ACTWB.Cells(27, 9 + j).Value = Str(Int(TC1(j) / 60.0#)) & "分" & Str(Int(TC1(j) - 60.0# * Int(TC1(j) / 60.0#))) & "秒"
                         ' Speed and distance are shown back in km/h and km by multiplying with
-                        ' Vlimit.
-                        ACTWB.Cells(28, 9 + j).Value = Vc2(j) * 3600.0# * Vlimit
+                        ' KmPerUnit.
+                        ACTWB.Cells(28, 9 + j).Value = Vc2(j) * 3600.0# * KmPerUnit
                         ACTWB.Cells(29, 9 + j).Value = stDumm(j)
-                        ACTWB.Cells(30, 9 + j).Value = SL1(j) * Vlimit
+                        ACTWB.Cells(30, 9 + j).Value = SL1(j) * KmPerUnit
                         dX = PtX(iMC + 1) - PtX(iMC)
                         dY = PtY(iMC + 1) - PtY(iMC)
                         ' Fraction of section iMC already covered: 0 at its start point, 1 at its
