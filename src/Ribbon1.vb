@@ -182,8 +182,8 @@ Partial Public Class Ribbon1
         End If
 
 
-        ' Maps a point index to a NameStation number; 0 means no station at that point. IDumm in
-        ' CalRun repeats the same point list, and the two must match.
+        ' Maps a point index to a NameStation number; 0 means no station at that point.
+        ' PtOfStation in CalRun repeats the same point list, and the two must match.
         ClaI1(PtStation, nPt, 0)
         PtStation(1) = 1
         PtStation(3) = 2
@@ -301,13 +301,13 @@ Partial Public Class Ribbon1
         Dim Slp As Double
         Dim FlagSt(3) As Integer
         Dim dX, dY As Double
-        Dim IDumm(11) As Integer
+        Dim PtOfStation(11) As Integer
         Dim Tol As Double
         Dim iMC As Integer
 
         Dim KmPerUnit As Double
         Dim iFlagEnd As Integer
-        Dim stDumm(3) As String
+        Dim stPassed(3) As String
         Dim FcTm2 As Double
         Dim nMoveCar As Integer
         Dim TC1(3), SL1(3), Sl2(3), tc2(3), Vc2(3) As Double
@@ -334,7 +334,7 @@ Partial Public Class Ribbon1
         iFlagEnd = 0
         For j = 1 To 3
             If MoveCar(j) <> 0 Then
-                stDumm(j) = ""
+                stPassed(j) = ""
             End If
         Next
 
@@ -348,24 +348,24 @@ Partial Public Class Ribbon1
 
         '停車パターンの設定
         ClaI2(StopStation, nPt, 3, 0)
-        IDumm(1) = 1
-        IDumm(2) = 3
-        IDumm(3) = 6
-        IDumm(4) = 8
-        IDumm(5) = 11
-        IDumm(6) = 13
-        IDumm(7) = 15
-        IDumm(8) = 18
-        IDumm(9) = 22
-        IDumm(10) = 25
-        IDumm(11) = 26
+        PtOfStation(1) = 1
+        PtOfStation(2) = 3
+        PtOfStation(3) = 6
+        PtOfStation(4) = 8
+        PtOfStation(5) = 11
+        PtOfStation(6) = 13
+        PtOfStation(7) = 15
+        PtOfStation(8) = 18
+        PtOfStation(9) = 22
+        PtOfStation(10) = 25
+        PtOfStation(11) = 26
         For j = 1 To 3
             If MoveCar(j) <> 0 Then
                 For i = 1 To 11
                     If StopStationIn(i, j) <> 0 Then
                         ' The flag is stored at the station's track point, so it is indexed by
                         ' point rather than by station.
-                        StopStation(IDumm(i), j) = i
+                        StopStation(PtOfStation(i), j) = i
                     End If
                 Next
             End If
@@ -409,7 +409,7 @@ Partial Public Class Ribbon1
                         ' PtStation(1) is set, so this walk back always finds a name.
                         For i = iMC To 1 Step -1
                             If PtStation(i) <> 0 Then
-                                stDumm(j) = NameStation(PtStation(i))
+                                stPassed(j) = NameStation(PtStation(i))
                                 Exit For
                             End If
                         Next i
@@ -438,7 +438,7 @@ Partial Public Class Ribbon1
                         ' Speed and distance are shown back in km/h and km by multiplying with
                         ' KmPerUnit.
                         ACTWB.Cells(28, 9 + j).Value = Vc2(j) * 3600.0# * KmPerUnit
-                        ACTWB.Cells(29, 9 + j).Value = stDumm(j)
+                        ACTWB.Cells(29, 9 + j).Value = stPassed(j)
                         ACTWB.Cells(30, 9 + j).Value = SL1(j) * KmPerUnit
                         dX = PtX(iMC + 1) - PtX(iMC)
                         dY = PtY(iMC + 1) - PtY(iMC)
