@@ -313,7 +313,7 @@ Partial Public Class Ribbon1
         Dim TC1(3), SL1(3), Sl2(3), tc2(3), Vc2(3) As Double
         Dim FLag1(3) As Integer
         Dim Angle As Double
-        Dim Tolx, TolL As Double
+        Dim TolL As Double
 
         ClaD1(tc2, 3, 0.0#)
         ClaD1(TC1, 3, 0.0#)
@@ -426,9 +426,8 @@ Partial Public Class Ribbon1
                         ' so the order matters. Example: 0.5 km left gives 0.501 of the set speed;
                         ' the 0.001 floor keeps the train moving.
                         If StopStation(iMC + 1, j) <> 0 Then            '停車
-                            Tolx = SmLng(iMC) - Sl2(j)
-                            If Tolx > 0.0# And Tolx < (1.0# / KmPerUnit) Then
-                                Vc2(j) = (0.001 + Tolx / (1.0# / KmPerUnit)) * Vc(j)
+                            If Tol > 0.0# And Tol < (1.0# / KmPerUnit) Then
+                                Vc2(j) = (0.001 + Tol / (1.0# / KmPerUnit)) * Vc(j)
                             End If
                         End If
 
