@@ -372,7 +372,7 @@ Partial Public Class Ribbon1
         Next
         If iBug = 1 Then
             DumpOut2I(" StopStationIn ", StopStationIn, 11, 3)
-            DumpOut2I(" StopStation ", StopStation, 26, 3)
+            DumpOut2I(" StopStation ", StopStation, nPt, 3)
         End If
 
         ACTWB.Cells(2, 2).Value = "３"
